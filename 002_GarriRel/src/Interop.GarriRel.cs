@@ -58,6 +58,47 @@ namespace GarriRel
         }
     }
 
+    [Guid("F79BCF4F-8C30-11D5-8E38-00024404787B")]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
+    public interface _IZenlanoCalcDataEvents
+    {
+    }
+
+    [ComEventInterface(typeof(_IZenlanoCalcDataEvents), typeof(_IZenlanoCalcDataEvents_EventProvider))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
+    [ComVisible(false)]
+    public interface _IZenlanoCalcDataEvents_Event
+    {
+    }
+
+    [TypeLibType(TypeLibTypeFlags.FDual | TypeLibTypeFlags.FDispatchable)]
+    public interface IZenlanoCalcData3
+    {
+        void GetErrReport(out int errRep);
+        void SetPoint(int indexNo, object pIPointData);
+        void CalcPoint_CrossCircleLine(object pICircle, object pILineData);
+        void CalcPoint_CrossCircle(object pICircle1, object pICircle2);
+        void CalcPoint_CrossLine(object pILineData1, object pILineData2);
+        void CalcPoint_GetResult(out int npCnt, object pIPos1, object pIPos2);
+        void CalcLine_Robust(int num, double dWeight);
+        void CalcCircle_Robust(int num, double dWeight);
+        void CalcCircle_GetResult(object pIFvCircle);
+        void CalcEllipse_Robust(int num, double dWeight);
+        void CalcEllipse_GetResult(object pIFvEllipse);
+        void CalcDistance_PointToLine(object pIPointData, object pILineData);
+        void CalcDistance_PluralPoint(int count);
+        void CalcDistance_GetResult(out double dDistance);
+        void CalcLine_PointToLine(object pIPointData, object pILineData);
+        void CalcLine_TwoLineCenter(object pILineData1, object pILineData2);
+        void CalcLine_TangentLine(object pIPointData, object pIFvCircle);
+        void CalcLine_GetResult(object pIFvLine);
+        void CalcLine_TwoPoint(object pIPointData1, object pIPointData2);
+        void CalcAngle_ForLineData(object pILineData, DIRECT_TYPE newDirect);
+        void CalcAngle_GetResult(out double dAngle, ANGLE_TYPE newVal);
+        void CalcAngle_CrossLine(object pILineData1, object pILineData2);
+    }
+
     public enum ANGLE_TYPE
     {
         DEGREE,

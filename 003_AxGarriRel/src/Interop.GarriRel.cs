@@ -225,7 +225,7 @@ namespace AxGarriRel {
             if ((object)(this.ocx) == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_ForLineData", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.CalcAngle_ForLineData(pILineData, GarriRel.DIRECT_TYPE.FIRST);
+            this.ocx.CalcAngle_ForLineData(pILineData, GarriRel.DIRECT_TYPE.R_DIRECT);
         }
         
         /// <summary>
@@ -245,7 +245,7 @@ namespace AxGarriRel {
             if ((object)(this.ocx) == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
-            this.ocx.CalcAngle_GetResult(out dAngle, GarriRel.ANGLE_TYPE.INN_ANGLE);
+            this.ocx.CalcAngle_GetResult(out dAngle, GarriRel.ANGLE_TYPE.DEGREE);
         }
         
         /// <summary>
