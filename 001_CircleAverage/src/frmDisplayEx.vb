@@ -1,0 +1,3 @@
+Public Class frmDisplayEx
+
+End Class
