@@ -3,10 +3,55 @@
 // through System.IO streams.
 using System;
 using System.IO;
+using System.Runtime.InteropServices;
 using FVXCOMIMAGELib;
 
 namespace AxFVXCOMFILEACCESSLib
 {
+    public class AxZenlanoFileAccess : Stubs.AxControl
+    {
+        // Codes for GetErrReport: 0 done, 1 the file can't be opened, read or written,
+        // 2 not a BMP or a BMP this reader doesn't take (only uncompressed 8-bit and 24-bit).
+        private const int ErrFile = 1, ErrFormat = 2;
+        private int errReport;
+
+        public string FilePath { get; set; }
+
+        /// <summary>Reads the BMP at FilePath into image; on failure image is left as it was.</summary>
+        public void LoadBitmap(object image)
+        {
+            var target = ZenlanoImage.From(image);
+            ZenlanoImage loaded = null;
+            Run(() => loaded = BmpFile.Read(FilePath));
+            target.SetImage(loaded.ImageWidth, loaded.ImageHeight, loaded.BitPerPixel, loaded.ImageType, loaded.Pixels);
+        }
+
+        public void SaveBitmap(object image)
+        {
+            var source = ZenlanoImage.From(image);
+            Run(() => BmpFile.Write(FilePath, source));
+        }
+
+        public void GetErrReport(out int errRep)
+        {
+            errRep = errReport;
+        }
+
+        private void Run(Action fileAccess)
+        {
+            try
+            {
+                fileAccess();
+                errReport = 0;
+            }
+            catch (Exception e)
+            {
+                errReport = e is InvalidDataException ? ErrFormat : ErrFile;
+                throw new COMException(e.Message + " (" + FilePath + ")", errReport);
+            }
+        }
+    }
+
     /// <summary>Uncompressed BMP files: 8-bit (read as gray, palette ignored) and 24-bit.</summary>
     internal static class BmpFile
     {
