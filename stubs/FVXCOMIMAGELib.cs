@@ -81,18 +81,19 @@ namespace FVXCOMIMAGELib
             return result;
         }
 
-        /// <summary>A 24-bit copy for display.</summary>
+        /// <summary>A 32-bit copy for display (Mono paints 24-bit bitmaps on double-buffered controls blank).</summary>
         internal Bitmap ToBitmap()
         {
-            var bitmap = new Bitmap(Math.Max(1, width), Math.Max(1, height), PixelFormat.Format24bppRgb);
-            var data = bitmap.LockBits(new Rectangle(0, 0, bitmap.Width, bitmap.Height), ImageLockMode.WriteOnly, PixelFormat.Format24bppRgb);
+            var bitmap = new Bitmap(Math.Max(1, width), Math.Max(1, height), PixelFormat.Format32bppRgb);
+            var data = bitmap.LockBits(new Rectangle(0, 0, bitmap.Width, bitmap.Height), ImageLockMode.WriteOnly, PixelFormat.Format32bppRgb);
             var row = new byte[data.Stride];
             for (int y = 0; y < height; y++)
             {
                 for (int x = 0; x < width; x++)
                 {
                     int i = (y * width + x) * BytesPerPixel;
-                    for (int k = 0; k < 3; k++) row[x * 3 + k] = BytesPerPixel == 1 ? Pixels[i] : Pixels[i + k];
+                    for (int k = 0; k < 3; k++) row[x * 4 + k] = BytesPerPixel == 1 ? Pixels[i] : Pixels[i + k];
+                    row[x * 4 + 3] = 255;
                 }
                 System.Runtime.InteropServices.Marshal.Copy(row, 0, data.Scan0 + y * data.Stride, data.Stride);
             }

@@ -1,0 +1,103 @@
+Imports System.Reflection
+
+''' <summary>
+''' Drives the program's forms as a user would: calls a form's handler as its button does, and
+''' answers the dialogs that the handler opens, in order, from a Windows Forms timer.
+''' </summary>
+Public Module Ui
+
+    ''' <summary>The text of every message box answered since the last Answer call.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    Private ReadOnly Pending As New Queue(Of Action(Of Form))
+    Private ReadOnly Answered As New HashSet(Of Form)
+    Private WithEvents Ticker As New Timer With {.Interval = 50}
+
+    ''' <summary>A fresh main form, with what frmMain_Load sets up before the user acts.</summary>
+    Public Function NewMain() As CircleAverage.frmMain
+        CircleAverage.My.MyProject.Forms.frmMain = Nothing
+        Dim main = CircleAverage.My.MyProject.Forms.frmMain
+        main.cmbSearchMode.Items.AddRange({"通常のパターン", "黒い線のパターン", "白い線のパターン", "不安定パターン"})
+        main.cmbSearchMode.SelectedIndex = 0
+        main.cmbPrecision.Items.AddRange({"通常精度", "高精度", "超高精度"})
+        main.cmbPrecision.SelectedIndex = 0
+        Dim display = CircleAverage.My.MyProject.Forms.frmDisplayEx
+        display.Show()
+        display.AxZenlanoDisplayEx1.CreateDisplay()
+        display.AxZenlanoDisplayEx1.DrawImage(main.AxZenlanoImage1.GetOcx)
+        Dim region = CType(Field(main, "m_GSearchExeRegion"), FVDATASLib.FvRectangle)
+        region.xs = -1 : region.ys = -1 : region.xe = -1 : region.ye = -1
+        Dim circle = CType(Field(main, "m_OuterCircle"), FVDATASLib.FvCircle)
+        circle.x = 200 : circle.y = 200 : circle.radius = 100
+        Return main
+    End Function
+
+    Public Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    ''' <summary>Calls a private handler (sender, e) of the form, as its control's event would.</summary>
+    Public Sub Click(ByVal target As Form, ByVal handler As String)
+        Try
+            target.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {target, EventArgs.Empty})
+        Catch ex As TargetInvocationException
+            Throw ex.InnerException
+        End Try
+    End Sub
+
+    ''' <summary>Queues the answers to the next dialogs, one each, in the order they open.</summary>
+    Public Sub Answer(ByVal ParamArray answers() As Action(Of Form))
+        Messages.Clear()
+        Pending.Clear()
+        For Each a In answers
+            Pending.Enqueue(a)
+        Next
+        Ticker.Start()
+    End Sub
+
+    Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+        Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Answered.Contains(f))
+        If dialog Is Nothing Then Return
+        Answered.Add(dialog)
+        Dim text = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(dialog)))
+        If Pending.Count = 0 Then
+            Ticker.Stop()
+            dialog.Close()
+        Else
+            Pending.Dequeue()(dialog)
+        End If
+    End Sub
+
+    ''' <summary>Presses the button with that text (OK, Yes, No in a message box).</summary>
+    Public Function Press(ByVal caption As String) As Action(Of Form)
+        Return Sub(f) Controls(f).OfType(Of Button)().First(Function(b) b.Text = caption).PerformClick()
+    End Function
+
+    ''' <summary>Fills the named fields, then presses the dialog's accept button.</summary>
+    Public Function Fill(ByVal ParamArray nameValue() As String) As Action(Of Form)
+        Return Sub(f)
+                   For i = 0 To nameValue.Length - 1 Step 2
+                       Controls(f).First(Function(c) c.Name = nameValue(i)).Text = nameValue(i + 1)
+                   Next
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Types the file name into a file dialog and accepts it.</summary>
+    Public Function FileName(ByVal path As String) As Action(Of Form)
+        Return Sub(f)
+                   Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub
+    End Function
+
+    Public Function Cancel() As Action(Of Form)
+        Return Sub(f) CType(f.CancelButton, Button).PerformClick()
+    End Function
+
+    Private Function Controls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Controls(c)))
+    End Function
+
+End Module
