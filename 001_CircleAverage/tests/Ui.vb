@@ -78,7 +78,8 @@ Public Module Ui
     Public Function Fill(ByVal ParamArray nameValue() As String) As Action(Of Form)
         Return Sub(f)
                    For i = 0 To nameValue.Length - 1 Step 2
-                       Controls(f).First(Function(c) c.Name = nameValue(i)).Text = nameValue(i + 1)
+                       Dim name = nameValue(i)
+                       Controls(f).First(Function(c) c.Name = name).Text = nameValue(i + 1)
                    Next
                    CType(f.AcceptButton, Button).PerformClick()
                End Sub
