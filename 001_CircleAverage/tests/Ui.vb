@@ -1,5 +1,7 @@
 Imports System.Reflection
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Drives the program's forms as a user would: calls a form's handler as its button does, and
 ''' answers the dialogs that the handler opens, in order, from a Windows Forms timer.
@@ -11,7 +13,38 @@ Public Module Ui
 
     Private ReadOnly Pending As New Queue(Of Action(Of Form))
     Private ReadOnly Answered As New HashSet(Of Form)
-    Private WithEvents Ticker As New Timer With {.Interval = 50}
+    Private WithEvents Ticker As Timer
+
+    Private Invoker As Control
+
+    ''' <summary>
+    ''' Runs a test's body on the one thread that runs every form of the tests, with its own message
+    ''' loop: a form must not be shown while forms of another, idle thread are open.
+    ''' </summary>
+    Public Sub Run(ByVal body As Action)
+        If Invoker Is Nothing Then
+            Dim ready As New Threading.ManualResetEvent(False)
+            Dim thread As New Threading.Thread(Sub()
+                                                   Invoker = New Control()
+                                                   Invoker.CreateControl()
+                                                   ready.Set()
+                                                   Application.Run()
+                                               End Sub)
+            thread.IsBackground = True
+            thread.SetApartmentState(Threading.ApartmentState.STA)
+            thread.Start()
+            ready.WaitOne()
+        End If
+        Dim failure As Exception = Nothing
+        Invoker.Invoke(Sub()
+                           Try
+                               body()
+                           Catch ex As Exception
+                               failure = ex
+                           End Try
+                       End Sub)
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+    End Sub
 
     ''' <summary>A fresh main form, with what frmMain_Load sets up before the user acts.</summary>
     Public Function NewMain() As CircleAverage.frmMain
@@ -52,6 +85,9 @@ Public Module Ui
         For Each a In answers
             Pending.Enqueue(a)
         Next
+        ' A timer ticks on the thread that made it: the one whose dialogs it answers.
+        If Ticker IsNot Nothing Then Ticker.Dispose()
+        Ticker = New Timer With {.Interval = 50}
         Ticker.Start()
     End Sub
 
