@@ -26,6 +26,11 @@ namespace AxGarriRel {
         /// </summary>
         public AxZenlanoCalcData() : 
                 base("f79bcf4e-8c30-11d5-8e38-00024404787b") {
+            // No COM here: the stand-in in stubs/GarriRel.cs is the ocx, and no ActiveX window is made.
+            this.ocx = new GarriRel.ZenlanoCalcData();
+        }
+
+        protected override void CreateHandle() {
         }
         
         /// <summary>
