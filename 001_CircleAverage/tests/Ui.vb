@@ -82,6 +82,7 @@ Public Module Ui
     Public Sub Answer(ByVal ParamArray answers() As Action(Of Form))
         Messages.Clear()
         Pending.Clear()
+        Answered.Clear()    ' a dialog component shows the same form each time
         For Each a In answers
             Pending.Enqueue(a)
         Next
