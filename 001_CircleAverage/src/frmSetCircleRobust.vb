@@ -82,9 +82,6 @@ Public Class frmSetCircleRobust
         Dim dbl_robust_weight As Double, i As Integer, err_report As Integer
         Dim pnt1 As New FVDATASLib.FvPoint
 
-        ' Clicks are ignored from here until a fit is rejected or fails.
-        m_blnIsSelecting = False
-
         '重みの値を確認
         If Not Integer.TryParse(txtRobustWeight.Text, int_robust_weight) Or int_robust_weight < 0 Then
             MsgBox("重みの値が不正です", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "エラー")
@@ -96,6 +93,8 @@ Public Class frmSetCircleRobust
 
         ' Three points are the fewest that fix a circle.
         If m_intPointNum >= 3 Then
+            ' Clicks are ignored from here until a fit is rejected or fails.
+            m_blnIsSelecting = False
             'ロバスト推定用計算データとして座標を登録
             For i = 0 To m_intPointNum - 1
                 pnt1.x = m_intPointDataX(i)
