@@ -34,7 +34,7 @@ Public Class ImageTests
     Public Sub SaveImageWritesWhatLoadsBack()
         Ui.Run(Sub()
             Dim main = Ui.NewMain()
-            Dim saved = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+            Dim saved = Path.Combine(Ui.TempDir, Guid.NewGuid().ToString() & ".bmp")
             Ui.Answer(Ui.FileName(Sample1))
             Ui.Click(main, "btnLoadImage_Click")
             Ui.Answer(Ui.FileName(saved))
@@ -49,7 +49,7 @@ Public Class ImageTests
     Public Sub LoadImageRejectsColourAndNonBmpFiles()
         Ui.Run(Sub()
             Dim main = Ui.NewMain()
-            Dim colour = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+            Dim colour = Path.Combine(Ui.TempDir, Guid.NewGuid().ToString() & ".bmp")
             Using b As New Bitmap(40, 30, Imaging.PixelFormat.Format24bppRgb)
                 b.Save(colour, Imaging.ImageFormat.Bmp)
             End Using
@@ -59,7 +59,7 @@ Public Class ImageTests
             Assert.Equal({512, 480, 8}, {main.AxZenlanoImage1.ImageWidth, main.AxZenlanoImage1.ImageHeight, main.AxZenlanoImage1.BitPerPixel})
             Assert.Equal(FVXCOMIMAGELib.FVXIMAGE_IMAGE_TYPE.FVXIMAGE_COLOR_MONO, main.AxZenlanoImage1.ImageType)
 
-            Dim text = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+            Dim text = Path.Combine(Ui.TempDir, Guid.NewGuid().ToString() & ".bmp")
             IO.File.WriteAllText(text, "not a bitmap")
             Ui.Answer(Ui.FileName(text), Ui.Press("OK"))
             Ui.Click(main, "btnLoadImage_Click")

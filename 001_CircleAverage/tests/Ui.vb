@@ -11,8 +11,12 @@ Public Module Ui
     ''' <summary>The text of every message box answered since the last Answer call.</summary>
     Public ReadOnly Messages As New List(Of String)
 
+    ''' <summary>A folder of the run's own, for the files the tests write; the file dialogs start in it.</summary>
+    Public ReadOnly TempDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "CircleAverage.Tests", Guid.NewGuid().ToString())).FullName
+
     Private ReadOnly Pending As New Queue(Of Action(Of Form))
     Private ReadOnly Answered As New HashSet(Of Form)
+    Private ReadOnly Seen As New Dictionary(Of Form, Integer)
     Private WithEvents Ticker As Timer
 
     Private Invoker As Control
@@ -58,6 +62,7 @@ Public Module Ui
         display.Show()
         display.AxZenlanoDisplayEx1.CreateDisplay()
         display.AxZenlanoDisplayEx1.DrawImage(main.AxZenlanoImage1.GetOcx)
+        main.GetType().GetField("m_strDirectory", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(main, TempDir)
         Dim region = CType(Field(main, "m_GSearchExeRegion"), FVDATASLib.FvRectangle)
         region.xs = -1 : region.ys = -1 : region.xe = -1 : region.ye = -1
         Dim circle = CType(Field(main, "m_OuterCircle"), FVDATASLib.FvCircle)
@@ -83,6 +88,7 @@ Public Module Ui
         Messages.Clear()
         Pending.Clear()
         Answered.Clear()    ' a dialog component shows the same form each time
+        Seen.Clear()
         For Each a In answers
             Pending.Enqueue(a)
         Next
@@ -95,6 +101,10 @@ Public Module Ui
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
         Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not Answered.Contains(f))
         If dialog Is Nothing Then Return
+        ' As a user would, wait until the dialog is ready: Mono's file dialog deadlocks when it is
+        ' accepted while it still lists its folder.
+        Seen(dialog) = If(Seen.ContainsKey(dialog), Seen(dialog), 0) + 1
+        If Seen(dialog) < 6 Then Return
         Answered.Add(dialog)
         Dim text = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         If text IsNot Nothing Then Messages.Add(CStr(text.GetValue(dialog)))
