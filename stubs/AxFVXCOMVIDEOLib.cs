@@ -16,6 +16,7 @@ namespace AxFVXCOMVIDEOLib
         private const int ErrPicture = 3;       // the picture is no longer an 8-bit gray BMP
 
         private string picturePath;
+        private int width, height;              // the picture's size at OpenDevice: the board's image size
         private int errReport;
 
         public string VideoConfFile { get; set; }
@@ -35,7 +36,9 @@ namespace AxFVXCOMVIDEOLib
                 string path = line.Substring("Picture=".Length).Trim();
                 string folder = Path.GetDirectoryName(Path.GetFullPath(VideoConfFile));
                 path = Path.Combine(folder, path);
-                ReadPicture(path);
+                ZenlanoImage picture = ReadPicture(path);
+                width = picture.ImageWidth;
+                height = picture.ImageHeight;
                 picturePath = path;
             }
             catch (Exception ex)
@@ -53,9 +56,8 @@ namespace AxFVXCOMVIDEOLib
 
         public void ChangeImageSize(object pIImage)
         {
-            ZenlanoImage picture = Grab();
-            ZenlanoImage.From(pIImage).SetImage(picture.ImageWidth, picture.ImageHeight, 8,
-                FVXIMAGE_IMAGE_TYPE.FVXIMAGE_COLOR_MONO, new byte[picture.Pixels.Length]);
+            if (width == 0) throw Fail(ErrNotOpen, "the capture board has not been opened");
+            ZenlanoImage.From(pIImage).SetImage(width, height, 8, FVXIMAGE_IMAGE_TYPE.FVXIMAGE_COLOR_MONO, new byte[width * height]);
         }
 
         public void GrabSync(object pIImage)
