@@ -126,7 +126,19 @@ Public Module Ui
     Public Function FileName(ByVal path As String) As Action(Of Form)
         Return Sub(f)
                    Controls(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                   CType(f.AcceptButton, Button).PerformClick()
+                   ' Mono's file dialog stops its thumbnail thread under a lock that the thread holds while it
+                   ' waits for this thread: take that lock first, pumping messages until it is free.
+                   Dim view = Controls(f).First(Function(c) c.GetType().Name = "MWFFileView")
+                   Dim creator = Field(view, "thumbCreator")
+                   Dim gate = If(creator Is Nothing, New Object, Field(creator, "lockobject"))
+                   While Not Threading.Monitor.TryEnter(gate)
+                       Application.DoEvents()
+                   End While
+                   Try
+                       CType(f.AcceptButton, Button).PerformClick()
+                   Finally
+                       Threading.Monitor.Exit(gate)
+                   End Try
                End Sub
     End Function
 
