@@ -6,7 +6,7 @@ Public Class VideoTests
 
     ''' <summary>A settings file of the stand-in board whose camera sees the picture.</summary>
     Private Shared Function Settings(ByVal picture As String) As String
-        Dim ini = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".ini")
+        Dim ini = Path.Combine(Ui.TempDir, Guid.NewGuid().ToString() & ".ini")
         File.WriteAllText(ini, "Picture=" & picture & vbLf)
         Return ini
     End Function
@@ -37,7 +37,7 @@ Public Class VideoTests
     Public Sub GrabShowsTheCamerasPictureUntilTheBoardIsClosed()
         Ui.Run(Sub()
             Dim main = Ui.NewMain()
-            Dim picture = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bmp")
+            Dim picture = Path.Combine(Ui.TempDir, Guid.NewGuid().ToString() & ".bmp")
             File.Copy(Path.Combine(Folder, "sample1.bmp"), picture)
             ' What frmMain_Load does with the chosen settings file.
             main.AxZenlanoVideo1.VideoConfFile = Settings(picture)
