@@ -535,8 +535,9 @@ Public Class frmMain
         Try
             AxZenlanoCorrelation1.SetPattern(AxZenlanoPattern1.GetOcx)
             AxZenlanoCorrelation1.Execute(AxZenlanoImage1.GetOcx, intResNum)
-            ' SearchNum is 1 in ApplyChanges, so only result 0 is read. When nothing is found, 0
-            ' is still returned and pResult is left as it was passed in.
+            ' SearchNum is 1 in ApplyChanges, so only result 0 is read. When nothing is found, -1
+            ' is returned without a message and pResult is left as it was passed in.
+            If intResNum = 0 Then Return -1
             If intResNum > 0 Then AxZenlanoCorrelation1.GetResult(0, pResult)
             Return 0
         Catch ex As Exception
