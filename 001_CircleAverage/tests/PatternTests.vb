@@ -87,7 +87,7 @@ Public Class PatternTests
             Ui.Click(main, "btnSetPattern_Click")
             ' the left half of the mark inverted
             Open(main, "btnLoadImage_Click", ImageFile(Function(x, y, g) If(x >= 366 AndAlso x < 400 AndAlso y >= 66 AndAlso y <= 133, 255 - g, g)))
-            Assert.Equal({0.0, 0.0}, Found(main))
+            Assert.Equal(-1, Invoke(main, "DoSearch", New FvSearchResult))
             Ui.Answer(Ui.Fill("txtXs", "0", "txtYs", "0", "txtXe", "33", "txtYe", "67"))
             Ui.Click(main, "btnSetPatternMask_Click")
             Assert.Equal({400.0, 100.0}, Found(main))
@@ -244,6 +244,8 @@ Public Class PatternTests
             Ui.Answer()
             Ui.Click(main, "btnSetStandard_Click")
             Assert.Empty(Ui.Messages)
+            Dim kept = CType(Ui.Field(main, "m_StandardPoint"), FvPoint)
+            Assert.Equal({400.0, 100}, {kept.x, kept.y})
                End Sub)
     End Sub
 
