@@ -24,9 +24,7 @@ Public Class ImageTests
             Assert.Equal(512, main.AxZenlanoImage1.ImageWidth)
             Assert.Equal(8, main.AxZenlanoImage1.BitPerPixel)
             Assert.Equal(FileGray(Sample1, 284, 300), CalcAverage(main, 284, 300))
-            Dim shown As New Bitmap(512, 480)
-            CircleAverage.My.MyProject.Forms.frmDisplayEx.AxZenlanoDisplayEx1.DrawToBitmap(shown, New Rectangle(0, 0, 512, 480))
-            Assert.Equal(FileGray(Sample1, 400, 100), CInt(shown.GetPixel(400, 100).R))
+            Assert.Equal(FileGray(Sample1, 400, 100), CInt(Ui.Shown().GetPixel(400, 100).R))
                End Sub)
     End Sub
 

@@ -46,12 +46,6 @@ Public Class PatternTests
         Return main
     End Function
 
-    Private Shared Function Shown() As Bitmap
-        Dim shot As New Bitmap(512, 480)
-        CircleAverage.My.MyProject.Forms.frmDisplayEx.AxZenlanoDisplayEx1.DrawToBitmap(shot, New Rectangle(0, 0, 512, 480))
-        Return shot
-    End Function
-
     ' Check point k, at pitch 20 degrees, of a circle of radius 93.
     Private Shared Function CheckPoint(x As Double, y As Double, k As Integer) As Point
         Return New Point(CInt(x + 93 * Math.Cos(k * Math.PI / 9)), CInt(y + 93 * Math.Sin(k * Math.PI / 9)))
@@ -139,7 +133,7 @@ Public Class PatternTests
             Dim found = CType(Ui.Field(main, "m_StandardPoint"), FvPoint)
             Assert.Equal({400.0, 100.0}, {found.x, found.y})
             Dim densities = CType(Ui.Field(main, "m_intStandardDensity"), Integer())
-            Dim shot = Shown()
+            Dim shot = Ui.Shown()
             For k = 0 To 18
                 Dim p = CheckPoint(192, 300, k)
                 Assert.Equal(Invoke(main, "CalcAverage", p.X, p.Y), densities(k))
@@ -156,7 +150,7 @@ Public Class PatternTests
             Open(main, "btnLoadImage_Click", "sample2.bmp")
             Ui.Click(main, "btnExecute_Click")
             Assert.Matches("^処理時間 : \d+\.\d\dms\r\nＮＧ数 : 1\r\n\r\nサーチ座標 : \( 406\.0 , 96\.0 \)\r\nズレＸ : 6\r\nズレＹ : -4\r\n$", main.txtResult.Text)
-            Dim shot = Shown()
+            Dim shot = Ui.Shown()
             For k = 0 To 17
                 Dim p = CheckPoint(198, 296, k)
                 Assert.Equal(k = 7, Red(shot.GetPixel(p.X - 3, p.Y - 3)) AndAlso Red(shot.GetPixel(p.X + 3, p.Y - 3)))

@@ -37,9 +37,7 @@ Public Class RobustCircleTests
             Assert.Equal({"この結果で良いですか？"}, Ui.Messages)
             Dim c = CType(Ui.Field(main, "m_OuterCircle"), FVDATASLib.FvCircle)
             Assert.Equal({256, 240, 80}, {c.x, c.y, c.radius}.Select(Function(v) CInt(v)))
-            Dim shownMain As New Bitmap(512, 480)
-            CircleAverage.My.MyProject.Forms.frmDisplayEx.AxZenlanoDisplayEx1.DrawToBitmap(shownMain, New Rectangle(0, 0, 512, 480))
-            Assert.Equal(Color.Blue.ToArgb(), shownMain.GetPixel(256, 320).ToArgb())
+            Assert.Equal(Color.Blue.ToArgb(), Ui.Shown().GetPixel(256, 320).ToArgb())
                End Sub)
     End Sub
 

@@ -70,6 +70,13 @@ Public Module Ui
         Return main
     End Function
 
+    ''' <summary>What frmDisplayEx shows: the image and its overlay.</summary>
+    Public Function Shown() As Bitmap
+        Dim shot As New Bitmap(512, 480)
+        CircleAverage.My.MyProject.Forms.frmDisplayEx.AxZenlanoDisplayEx1.DrawToBitmap(shot, New Rectangle(0, 0, 512, 480))
+        Return shot
+    End Function
+
     Public Function Field(ByVal target As Object, ByVal name As String) As Object
         Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
     End Function

@@ -49,10 +49,9 @@ Public Class VideoTests
 
             File.Copy(Path.Combine(Folder, "sample2.bmp"), picture, True)
             Ui.Click(main, "btnGrab_Click")
-            Dim gray As Integer, shown As New Bitmap(512, 480)
+            Dim gray As Integer
             main.AxZenlanoImage1.GetPixel(New FVDATASLib.FvPoint With {.x = 400, .y = 100}, gray)
-            CircleAverage.My.MyProject.Forms.frmDisplayEx.AxZenlanoDisplayEx1.DrawToBitmap(shown, New Rectangle(0, 0, 512, 480))
-            Assert.Equal({220, 220}, {gray, CInt(shown.GetPixel(400, 100).R)})    ' sample1 has 30 there
+            Assert.Equal({220, 220}, {gray, CInt(Ui.Shown().GetPixel(400, 100).R)})    ' sample1 has 30 there
 
             main.GetType().GetMethod("frmMain_FormClosed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {main, New FormClosedEventArgs(CloseReason.UserClosing)})
             Ui.Answer(Ui.Press("OK"))
