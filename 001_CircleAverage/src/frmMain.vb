@@ -66,10 +66,12 @@ Public Class frmMain
                 AxZenlanoVideo1.VideoConfFile = m_strVideoConfFilePath
                 Try
                     AxZenlanoVideo1.OpenDevice()
+                    ' frmMain_FormClosed closes the device only when this flag is set.
+                    m_blnVideoOpened = True
                 Catch ex As Exception
                     AxZenlanoVideo1.GetErrReport(intErr)
                     MsgBox("キャプチャボードのオープンに失敗しました｡ ErrCode = " & intErr.ToString() & vbCrLf & "画像ファイルのみの利用になります。", MsgBoxStyle.Exclamation, "エラー")
-                    Exit Sub
+                    GoTo ImageFilesOnly
                 End Try
 
                 '取込みイメージの設定
@@ -80,18 +82,16 @@ Public Class frmMain
                 Catch ex As Exception
                     AxZenlanoVideo1.GetErrReport(intErr)
                     MsgBox("ビデオの取込に失敗しました｡ ErrCode = " & intErr.ToString() & vbCrLf & "画像ファイルのみの利用になります。", MsgBoxStyle.Exclamation, "エラー")
-                    Exit Sub
+                    GoTo ImageFilesOnly
                 End Try
 
-                ' This flag is set only after a successful open and grab, and frmMain_FormClosed
-                ' closes the device only when it is set.
-                m_blnVideoOpened = True
                 btnGrab.Enabled = True
             End If
         Else
             End
         End If
 
+ImageFilesOnly:
         'オーバーレイ確保
         frmDisplayEx.Show()
         frmDisplayEx.AxZenlanoDisplayEx1.CreateDisplay()
@@ -122,8 +122,7 @@ Public Class frmMain
     '******************************************************************************
     Private Sub frmMain_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
-        ' CloseDevice is called only when frmMain_Load opened the device and completed its first
-        ' grab.
+        ' CloseDevice is called only when frmMain_Load opened the device.
         If m_blnVideoOpened = True Then
             AxZenlanoVideo1.CloseDevice()
         End If
@@ -226,7 +225,7 @@ Public Class frmMain
         OpenFileDialog1.Filter = "pattern file(*.pat)|*.pat"
         OpenFileDialog1.DefaultExt = "*.pat"
 
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         If OpenFileDialog1.FileName.Length <> 0 Then
             Try
@@ -251,7 +250,7 @@ Public Class frmMain
         SaveFileDialog1.Filter = "pattern file(*.pat)|*.pat"
         SaveFileDialog1.DefaultExt = "*.pat"
 
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName.Length <> 0 Then
             Try
@@ -300,7 +299,7 @@ Public Class frmMain
         OpenFileDialog1.Filter = "bitmap file(*.bmp)|*.bmp"
         OpenFileDialog1.DefaultExt = "*.bmp"
 
-        OpenFileDialog1.ShowDialog()
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         If OpenFileDialog1.FileName.Length > 0 Then
             Dim intErr As Integer
@@ -341,7 +340,7 @@ Public Class frmMain
         SaveFileDialog1.Filter = "bitmap file(*.bmp)|*.bmp"
         SaveFileDialog1.DefaultExt = "*.bmp"
 
-        SaveFileDialog1.ShowDialog()
+        If SaveFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         If SaveFileDialog1.FileName.Length > 0 Then
             Dim intErr As Integer
@@ -846,7 +845,11 @@ Public Class frmMain
         AxZenlanoFileAccess1.FilePath() = My.Application.Info.DirectoryPath & "\sample1.bmp"
         ' The sample files are read from the application directory, not from m_strDirectory, which
         ' holds the current directory at start-up.
-        AxZenlanoFileAccess1.LoadBitmap(AxZenlanoImage1.GetOcx)
+        Try
+            AxZenlanoFileAccess1.LoadBitmap(AxZenlanoImage1.GetOcx)
+        Catch ex As Exception
+            ' GetErrReport below gives the code of the failure.
+        End Try
         Dim intErr As Integer
         AxZenlanoFileAccess1.GetErrReport(intErr)
         If intErr <> 0 Then
@@ -859,7 +862,11 @@ Public Class frmMain
         MsgBox("マスタ画像読み込み")
 
         AxZenlanoPattern1.LoadPattrenFileName = My.Application.Info.DirectoryPath & "\sample.pat"
-        AxZenlanoPattern1.Load()
+        Try
+            AxZenlanoPattern1.Load()
+        Catch ex As Exception
+            ' GetErrReport below gives the code of the failure.
+        End Try
         AxZenlanoPattern1.GetErrReport(intErr)
         If intErr <> 0 Then
             MsgBox("sample.patが読み込めませんでした")
@@ -879,7 +886,11 @@ Public Class frmMain
 
         'サンプル検査対象画像読み込み
         AxZenlanoFileAccess1.FilePath() = My.Application.Info.DirectoryPath & "\sample2.bmp"
-        AxZenlanoFileAccess1.LoadBitmap(AxZenlanoImage1.GetOcx)
+        Try
+            AxZenlanoFileAccess1.LoadBitmap(AxZenlanoImage1.GetOcx)
+        Catch ex As Exception
+            ' GetErrReport below gives the code of the failure.
+        End Try
         AxZenlanoFileAccess1.GetErrReport(intErr)
         If intErr <> 0 Then
             MsgBox("sample2.bmpが読み込めませんでした")

@@ -12,8 +12,8 @@ Public Class frmSelectVideoConfFile
         OpenFileDialog1.Filter = "ini file(*.ini)|*.ini"
         OpenFileDialog1.DefaultExt = "*.INI"
 
-        ' A cancel leaves FileName at its previous value, so the box keeps the last chosen path.
-        OpenFileDialog1.ShowDialog()
+        ' A cancel leaves the box as it is.
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
 
         'ダイアログでビデオ設定ファイルを選択した時
         If OpenFileDialog1.FileName.Length > 0 Then

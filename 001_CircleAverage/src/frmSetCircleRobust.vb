@@ -78,16 +78,14 @@ Public Class frmSetCircleRobust
     End Sub
 
     Private Sub btnRobust_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRobust.Click
-        Dim int_robust_weight As Integer
         Dim dbl_robust_weight As Double, i As Integer, err_report As Integer
         Dim pnt1 As New FVDATASLib.FvPoint
 
         '重みの値を確認
-        If Not Integer.TryParse(txtRobustWeight.Text, int_robust_weight) Or int_robust_weight < 0 Then
+        If Not Double.TryParse(txtRobustWeight.Text, dbl_robust_weight) Or dbl_robust_weight < 0 Then
             MsgBox("重みの値が不正です", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "エラー")
             Exit Sub
         End If
-        dbl_robust_weight = int_robust_weight
 
 
 

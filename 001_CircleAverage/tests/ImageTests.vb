@@ -66,4 +66,35 @@ Public Class ImageTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub CancelledFileDialogsReadAndWriteNothing()
+        Ui.Run(Sub()
+            Dim main = Ui.NewMain()
+            Dim pat = Path.Combine(Ui.TempDir, Guid.NewGuid().ToString() & ".pat")
+            Dim bmp = Path.ChangeExtension(pat, ".bmp")
+            Dim cancel = Sub(handler As String)
+                             Ui.Answer(Ui.Cancel())
+                             Ui.Click(main, handler)
+                             Assert.Empty(Ui.Messages)
+                         End Sub
+            ' Each dialog is cancelled after the last file chosen in it was of the other kind.
+            Ui.Answer(Ui.FileName(Sample1))
+            Ui.Click(main, "btnLoadImage_Click")
+            Ui.Answer(Ui.FileName(bmp))
+            Ui.Click(main, "btnSaveImage_Click")
+            Dim saved = File.ReadAllBytes(bmp)
+            cancel("btnLoadPattern_Click")
+            cancel("btnSavePattern_Click")
+            Assert.Equal(saved, File.ReadAllBytes(bmp))
+            Ui.Answer(Ui.FileName(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "sample.pat")))
+            Ui.Click(main, "btnLoadPattern_Click")
+            Ui.Answer(Ui.FileName(pat))
+            Ui.Click(main, "btnSavePattern_Click")
+            saved = File.ReadAllBytes(pat)
+            cancel("btnLoadImage_Click")
+            cancel("btnSaveImage_Click")
+            Assert.Equal(saved, File.ReadAllBytes(pat))
+               End Sub)
+    End Sub
+
 End Class

@@ -52,7 +52,7 @@ Public Class RobustCircleTests
                                        ClickAt(dialog, OnCircle(180), OnCircle(270))    ' still taken
                                        dialog.txtRobustWeight.Text = "x"
                                        Ui.Press("実行")(dialog)
-                                       dialog.txtRobustWeight.Text = "10"
+                                       dialog.txtRobustWeight.Text = "2.5"
                                        Ui.Press("実行")(dialog)
                                        counts.Add(CInt(Ui.Field(dialog, "m_intPointNum")))
                                        ClickAt(dialog, New Point(100, 100), New Point(150, 150), New Point(200, 200))

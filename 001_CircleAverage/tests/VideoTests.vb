@@ -23,6 +23,14 @@ Public Class VideoTests
                                            End Sub), Ui.FileName(ini))
             Assert.Equal(DialogResult.OK, dialog.ShowDialog())
             Assert.Equal(ini, dialog.strVideoConfFilePath)
+            Dim typed = Settings(Path.Combine(Folder, "sample2.bmp"))
+            Ui.Answer(Sub(f) f.BeginInvoke(Sub()
+                                               f.Controls("txtConfFile").Text = typed
+                                               Ui.Press("参照")(f)
+                                               Ui.Press("OK")(f)
+                                           End Sub), Ui.Cancel())
+            Assert.Equal(DialogResult.OK, dialog.ShowDialog())
+            Assert.Equal(typed, dialog.strVideoConfFilePath)
             Ui.Answer(Sub(f)
                           CType(f.Controls("chkNotUseCamera"), CheckBox).Checked = True
                           Ui.Press("OK")(f)

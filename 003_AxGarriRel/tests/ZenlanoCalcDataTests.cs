@@ -155,6 +155,9 @@ public class ZenlanoCalcDataTests
         Assert.Equal(-135, Angle(), 9);
         ax.CalcAngle_ForLineData(L(0, 0, 10, -10), DIRECT_TYPE.U_DIRECT);
         Assert.Equal(-45, Angle(), 9);
+        ax.CalcAngle_ForLineData(L(0, 0, 10, -10));    // the wrapper's defaults: rightward, in degrees
+        ax.CalcAngle_GetResult(out double byDefault);
+        Assert.Equal(45, byDefault, 9);
         ax.CalcAngle_ForLineData(L(0, 0, -10, 0), DIRECT_TYPE.R_DIRECT);
         Assert.Equal(180, Angle(), 9);
         ax.CalcAngle_CrossLine(L(0, 0, 10, 0), L(0, 0, -10, -10));
