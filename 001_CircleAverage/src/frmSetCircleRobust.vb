@@ -41,9 +41,7 @@ Public Class frmSetCircleRobust
     ''' </summary>
     Public ReadOnly Property CheckCircle() As Boolean
         Get
-            Dim p As Boolean
-            p = m_blnIsCircleSet
-            CheckCircle = p
+            CheckCircle = m_blnIsCircleSet
         End Get
     End Property
 
