@@ -24,28 +24,8 @@ namespace GarriRel
         private IConnectionPoint m_ConnectionPoint;
         private void Init()
         {
-            IConnectionPoint iconnectionPoint = null;
-            Guid guid = new Guid(new byte[]
-			{
-				79,
-				207,
-				155,
-				247,
-				48,
-				140,
-				213,
-				17,
-				142,
-				56,
-				0,
-				2,
-				68,
-				4,
-				120,
-				123
-			});
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref guid, out iconnectionPoint);
-            this.m_ConnectionPoint = iconnectionPoint;
+            Guid guid = typeof(_IZenlanoCalcDataEvents).GUID;
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref guid, out this.m_ConnectionPoint);
             this.m_aEventSinkHelpers = new ArrayList();
         }
         public _IZenlanoCalcDataEvents_EventProvider(object container)
