@@ -37,7 +37,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void GetErrReport(out int errRep) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("GetErrReport", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.GetErrReport(out errRep);
@@ -47,7 +47,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void SetPoint(int indexNo, object pIPointData) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("SetPoint", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.SetPoint(indexNo, pIPointData);
@@ -57,7 +57,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcPoint_CrossCircleLine(object pICircle, object pILineData) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcPoint_CrossCircleLine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcPoint_CrossCircleLine(pICircle, pILineData);
@@ -67,7 +67,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcPoint_CrossCircle(object pICircle1, object pICircle2) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcPoint_CrossCircle", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcPoint_CrossCircle(pICircle1, pICircle2);
@@ -77,7 +77,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcPoint_CrossLine(object pILineData1, object pILineData2) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcPoint_CrossLine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcPoint_CrossLine(pILineData1, pILineData2);
@@ -87,7 +87,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcPoint_GetResult(out int npCnt, object pIPos1, object pIPos2) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcPoint_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcPoint_GetResult(out npCnt, pIPos1, pIPos2);
@@ -97,7 +97,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcLine_Robust(int num, double dWeight) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcLine_Robust", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcLine_Robust(num, dWeight);
@@ -107,7 +107,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcCircle_Robust(int num, double dWeight) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcCircle_Robust", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcCircle_Robust(num, dWeight);
@@ -117,7 +117,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcCircle_GetResult(object pIFvCircle) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcCircle_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcCircle_GetResult(pIFvCircle);
@@ -127,7 +127,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcEllipse_Robust(int num, double dWeight) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcEllipse_Robust", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcEllipse_Robust(num, dWeight);
@@ -137,7 +137,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcEllipse_GetResult(object pIFvEllipse) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcEllipse_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcEllipse_GetResult(pIFvEllipse);
@@ -147,7 +147,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcDistance_PointToLine(object pIPointData, object pILineData) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcDistance_PointToLine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcDistance_PointToLine(pIPointData, pILineData);
@@ -157,7 +157,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcDistance_PluralPoint(int count) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcDistance_PluralPoint", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcDistance_PluralPoint(count);
@@ -167,7 +167,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcDistance_GetResult(out double dDistance) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcDistance_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcDistance_GetResult(out dDistance);
@@ -177,7 +177,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcLine_PointToLine(object pIPointData, object pILineData) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcLine_PointToLine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcLine_PointToLine(pIPointData, pILineData);
@@ -187,7 +187,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcLine_TwoLineCenter(object pILineData1, object pILineData2) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcLine_TwoLineCenter", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcLine_TwoLineCenter(pILineData1, pILineData2);
@@ -197,7 +197,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcLine_TangentLine(object pIPointData, object pIFvCircle) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcLine_TangentLine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcLine_TangentLine(pIPointData, pIFvCircle);
@@ -207,7 +207,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcLine_GetResult(object pIFvLine) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcLine_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcLine_GetResult(pIFvLine);
@@ -217,7 +217,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcLine_TwoPoint(object pIPointData1, object pIPointData2) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcLine_TwoPoint", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcLine_TwoPoint(pIPointData1, pIPointData2);
@@ -227,7 +227,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcAngle_ForLineData(object pILineData) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_ForLineData", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcAngle_ForLineData(pILineData, GarriRel.DIRECT_TYPE.R_DIRECT);
@@ -237,7 +237,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcAngle_ForLineData(object pILineData, GarriRel.DIRECT_TYPE newDirect) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_ForLineData", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcAngle_ForLineData(pILineData, newDirect);
@@ -247,7 +247,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcAngle_GetResult(out double dAngle) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcAngle_GetResult(out dAngle, GarriRel.ANGLE_TYPE.DEGREE);
@@ -257,7 +257,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcAngle_GetResult(out double dAngle, GarriRel.ANGLE_TYPE newVal) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_GetResult", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcAngle_GetResult(out dAngle, newVal);
@@ -267,7 +267,7 @@ namespace AxGarriRel {
         /// Calls the 計算データの演算ライブラリ method
         /// </summary>
         public virtual void CalcAngle_CrossLine(object pILineData1, object pILineData2) {
-            if ((object)(this.ocx) == null) {
+            if (this.ocx == null) {
                 throw new System.Windows.Forms.AxHost.InvalidActiveXStateException("CalcAngle_CrossLine", System.Windows.Forms.AxHost.ActiveXInvokeKind.MethodInvoke);
             }
             this.ocx.CalcAngle_CrossLine(pILineData1, pILineData2);
